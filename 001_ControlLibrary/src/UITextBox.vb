@@ -152,10 +152,20 @@ Partial Public Class UITextBox
         End Set
     End Property
 
-    <Browsable(False)> ReadOnly Property BizO() As Object
+    <Browsable(False)> Property BizO() As Object
         Get
             Return mObjBizO
         End Get
+        Set(ByVal Value As Object)
+            mObjBizO = Value
+            BizoClearObjects()
+            BizOAssignObjects()
+            If Value Is Nothing Then Exit Property
+            If SelfPopulate Then
+                Refresh()
+                If ValidateOnPopulate Then Validate()
+            End If
+        End Set
     End Property
 
 #Region "Business Object / Business Rules"
@@ -380,7 +390,7 @@ Partial Public Class UITextBox
             If Loading Then Exit Sub
 
             If CType(BizO, BusinessBase).UsingCProps Then
-                CType(BizO, BusinessBaseCProps).Prop(PropName) = value
+                CType(BizO, BusinessBaseCProps).Prop(PropName, value)
             Else
                 If PropertyObject Is Nothing Then Exit Sub
                 If PropertyObject.CanWrite Then
