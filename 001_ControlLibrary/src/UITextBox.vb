@@ -562,7 +562,6 @@ Partial Public Class UITextBox
 
     Private Sub txtMain_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMain.Enter
         txtMain.SuspendLayout()
-        txtMain.Select()
         ' Selecting all on entry lets typing replace the whole value.
         txtMain.SelectAll()
         txtMain.ResumeLayout()
