@@ -26,7 +26,7 @@ Public Class ControlLibraryTests
         props.SetValue("Name", "Ann")
         Assert.Equal("Ann", props.GetValue("Name"))
         Assert.Equal("A value must be entered for this item.", Assert.Throws(Of Exception)(Sub() props.Prop("Name", "")).Message)
-        Assert.Equal("", CType(props.GetAllData(), Structures.structTEST).Name)
+        Assert.Equal("Ann", CType(props.GetAllData(), Structures.structTEST).Name)
         Assert.Throws(Of Exception)(Sub() props.Prop("Name", New String("x"c, 51)))
         Assert.Equal("Type could not be loaded.", Assert.Throws(Of Exception)(Function() New BusinessBaseCProps("No.Such.Type")).Message)
     End Sub

@@ -89,7 +89,7 @@ Public Class Form1Tests
             Find(Of CheckBox)(f, "chkSelfValidateOnChange").Checked = False
             Inner(f).Focus()
             Inner(f).Text = "Later"
-            Assert.Equal("", Find(Of Label)(f, "lblResult").Text)
+            Assert.Equal("World", Find(Of Label)(f, "lblResult").Text)
             Find(Of TextBox)(f, "txtInput").Focus()
             Application.DoEvents()
             Assert.Equal("Later", Find(Of Label)(f, "lblResult").Text)

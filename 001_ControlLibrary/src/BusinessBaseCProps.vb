@@ -60,10 +60,12 @@ Public Class BusinessBaseCProps
             ' Only public fields match. An unknown name leaves fInfo Nothing, and the next line
             ' throws.
             Dim fInfo As Reflection.FieldInfo = VTType.GetField(propName)
+            ' The rules check a copy that holds the new value, so a broken rule leaves the
+            ' structure as it was.
+            Dim vtCheck As ValueType = CType(Runtime.CompilerServices.RuntimeHelpers.GetObjectValue(mVTProps), ValueType)
+            fInfo.SetValue(vtCheck, val)
+            BusinessRules.Validate.Validation.ValidateAndThrow(vtCheck, propName)
             fInfo.SetValue(mVTProps, val)
-            ' Runs after the write, so the rules check the structure that already holds the new
-            ' value.
-            BusinessRules.Validate.Validation.ValidateAndThrow(mVTProps, propName)
         Catch ex As Exception
             Throw ex
         End Try
