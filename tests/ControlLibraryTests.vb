@@ -18,6 +18,7 @@ Public Class ControlLibraryTests
                 mName = value
             End Set
         End Property
+        Public Property Nick As String
     End Class
 
     <Fact>
@@ -88,6 +89,24 @@ Public Class ControlLibraryTests
         box.UseCustomReadOnly = True
         box.ReadOnly = False
         Assert.True(box.ReadOnly)
+    End Sub
+
+    <Fact>
+    Public Sub TextBoxBoundBeforePropNameRefreshesNothingAndKeepsItsSwitchesWhenRefreshFails()
+        Dim person As New Person
+        Dim box As New UITextBox
+        box.BizO = person
+        box.PropName = "Nick"
+        box.Text = "Bo"
+        Assert.Equal("Bo", person.Nick)
+        person.Nick = Nothing
+        box.Refresh()
+        Assert.Equal("", box.Text)
+
+        Dim unset As New UITextBox With {.PropName = "Name"}
+        Assert.Equal("A value must be set for this item.",
+            Assert.ThrowsAny(Of Exception)(Sub() unset.BizO = New BusinessBaseCProps(GetType(Structures.structTEST).FullName)).Message)
+        Assert.True(unset.SelfValidate AndAlso unset.ValidateOnChange)
     End Sub
 
 End Class

@@ -70,7 +70,7 @@ Partial Public Class UITextBox
         End Get
         Set(ByVal value As String)
             ' Setting the inner text raises TextChanged first, which may already validate and
-            ' write to the business object before the lookups below run.
+            ' write to the business object; that check runs the lookups itself.
             txtMain.Text = value
             BizOAssignObjects()
             BizoSetValue(value)
@@ -361,8 +361,8 @@ Partial Public Class UITextBox
     End Sub
 
     ''' <summary>
-    ''' The non-CProps result is always a String. The CProps result is whatever Prop stores,
-    ''' which Refresh converts with CType.
+    ''' The non-CProps result is a String, or Nothing for a Nothing value. The CProps result is
+    ''' whatever Prop stores, which Refresh converts with CType.
     ''' </summary>
     Protected Function BizoGetValue() As Object
         If BizO Is Nothing Then Return Nothing
@@ -373,7 +373,7 @@ Partial Public Class UITextBox
             If PropertyObject Is Nothing Then
                 Return Nothing
             Else
-                Return PropertyObject.GetValue(BizO, Nothing).ToString
+                Return PropertyObject.GetValue(BizO, Nothing)?.ToString
             End If
         End If
     End Function
@@ -432,15 +432,13 @@ Partial Public Class UITextBox
     End Sub
 
     Public Shadows Sub Refresh()
-        Dim blnOldSB As Boolean
-        Dim blnOldSV As Boolean
+        Dim blnOldSB As Boolean = Me.SelfValidate
+        Dim blnOldSV As Boolean = Me.ValidateOnChange
         Try
             MyBase.Refresh()
 
             If Me.BizO Is Nothing Then Exit Sub
 
-            blnOldSB = Me.SelfValidate
-            blnOldSV = Me.ValidateOnChange
             ' Both flags are switched off so copying the business value into the box triggers
             ' no rule check.
             Me.ValidateOnChange = False
@@ -451,6 +449,9 @@ Partial Public Class UITextBox
             Me.ValidateOnChange = blnOldSV
             Me.SelfValidate = blnOldSB
         Catch exc As Exception
+            ' A failed read or write must not leave validation switched off.
+            Me.ValidateOnChange = blnOldSV
+            Me.SelfValidate = blnOldSB
             Throw exc
         End Try
     End Sub
@@ -509,6 +510,8 @@ Partial Public Class UITextBox
 
         If SelfValidate = True Then
             If BizO IsNot Nothing Then
+                ' A PropName change or a Text assignment can get here before the lookups ran.
+                BizOAssignObjects()
                 ' Reflection wraps exceptions thrown by the property setter, so the inner
                 ' exception carries the rule message.
                 objTextBox = CType(sender, TextBox)
