@@ -19,7 +19,7 @@ Public Class Form1
 
     Private Sub UITextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles UITextBox1.Validated
         ' mObjBizo is only set in cmdGO_Click, and the box stays disabled until then.
-        lblResult.Text = mObjBizo.Prop("Name")
+        lblResult.Text = mObjBizo.Prop(UITextBox1.PropName)
     End Sub
 
     Private Sub chk_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkSelfPopulate.CheckedChanged, chkSelfValidateOnChange.CheckedChanged, chkSelfValidate.CheckedChanged, chkValidateOnNoChange.CheckedChanged
