@@ -432,8 +432,8 @@ Partial Public Class UITextBox
     End Sub
 
     Public Shadows Sub Refresh()
-        Dim blnOldSB As Boolean = Me.SelfValidate
-        Dim blnOldSV As Boolean = Me.ValidateOnChange
+        Dim blnOldSelfValidate As Boolean = Me.SelfValidate
+        Dim blnOldValidateOnChange As Boolean = Me.ValidateOnChange
         Try
             MyBase.Refresh()
 
@@ -446,12 +446,12 @@ Partial Public Class UITextBox
             ' The Text setter still writes the same value back to the business object, and
             ' TextChanged leaves the changed flag set, so the next focus loss validates.
             Me.Text = CType(BizoGetValue(), String)
-            Me.ValidateOnChange = blnOldSV
-            Me.SelfValidate = blnOldSB
+            Me.ValidateOnChange = blnOldValidateOnChange
+            Me.SelfValidate = blnOldSelfValidate
         Catch exc As Exception
             ' A failed read or write must not leave validation switched off.
-            Me.ValidateOnChange = blnOldSV
-            Me.SelfValidate = blnOldSB
+            Me.ValidateOnChange = blnOldValidateOnChange
+            Me.SelfValidate = blnOldSelfValidate
             Throw exc
         End Try
     End Sub
@@ -489,7 +489,7 @@ Partial Public Class UITextBox
 #End Region
 
 #Region "TextBox Events"
-    Private Sub MyBase_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMain.SizeChanged
+    Private Sub txtMain_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtMain.SizeChanged
         ' Forces control's height to fixed height.  (Not MultiLine)
         Me.SuspendLayout()
         ' The control stays one pixel taller than the inner box, for example 20 becomes 21,
@@ -579,7 +579,7 @@ Partial Public Class UITextBox
                 objMethParam = New Object() {Me, DescriptiveText}
                 ' mMethDesc stays Nothing until BizOAssignObjects has run, so no help text is
                 ' sent before binding.
-                mMethDesc.Invoke(BizO, objMethParam)       ' run validation method of the bizo
+                mMethDesc.Invoke(BizO, objMethParam)       ' run help-text method of the bizo
             End If
         Catch objExc As Exception
             'Object that is to be validated 
@@ -598,7 +598,7 @@ Partial Public Class UITextBox
 
         If mMethDesc IsNot Nothing Then
             objMethParam = New Object() {Nothing, String.Empty}
-            mMethDesc.Invoke(BizO, objMethParam)       ' run validation method of the bizo
+            mMethDesc.Invoke(BizO, objMethParam)       ' run help-text method of the bizo
         End If
 
         ' I'm simply calling ThrowDescriptiveText in this event to clear
