@@ -12,7 +12,7 @@ Public Class BusinessBaseCProps
     ''' would lose the change.
     ''' </summary>
     Dim mVTProps As ValueType
-    Private lType As Type
+    Private mVTType As Type
 
 #End Region
 
@@ -21,8 +21,8 @@ Public Class BusinessBaseCProps
     Public ReadOnly Property VTType As Type
         Get
             Try
-                If lType Is Nothing Then lType = mVTProps.GetType
-                Return lType
+                If mVTType Is Nothing Then mVTType = mVTProps.GetType
+                Return mVTType
             Catch ex As Exception
                 Throw ex
             End Try
@@ -39,8 +39,8 @@ Public Class BusinessBaseCProps
         MyBase.UsingCProps = True
 
         Try
-            ' This local shadows the field, which VTType fills later. Without an assembly name,
-            ' only this assembly or mscorlib is searched.
+            ' Without an assembly name, only this assembly or mscorlib is searched. VTType reads
+            ' the type again from the created instance.
             Dim lType As Type = Type.GetType(typeName)
             If lType Is Nothing Then Throw New Exception("Type could not be loaded.")
             mVTProps = CType(Activator.CreateInstance(lType), ValueType)
