@@ -12,16 +12,10 @@ Public Class BusinessErrors
     '---------------------------------------------------------------------------------------------------
     Public Overloads Function Add(ByVal strProperty As String, ByVal strMessage As String) As Integer
 
-        Dim intReturnValue As Integer
-        Dim trac As New structErrors
-        trac.errProperty = strProperty
-        trac.errMessage = strMessage
-        'Return
-        intReturnValue = MyBase.List.Add(trac)
-        ' The list already holds a boxed copy, so this only resets the local variable and the
-        ' stored entry is unchanged.
-        trac = Nothing
-        Return intReturnValue
+        Dim entry As New structErrors
+        entry.errProperty = strProperty
+        entry.errMessage = strMessage
+        Return MyBase.List.Add(entry)
     End Function
 
     '---------------------------------------------------------------------------------------------------
@@ -40,9 +34,9 @@ Public Class BusinessErrors
     ''' </summary>
     Public ReadOnly Property Item(ByVal strProp As String) As structErrors
         Get
-            For Each trc As structErrors In List
-                If trc.errProperty.Equals(strProp) Then
-                    Return trc
+            For Each entry As structErrors In List
+                If entry.errProperty.Equals(strProp) Then
+                    Return entry
                 End If
             Next
             Return Nothing
