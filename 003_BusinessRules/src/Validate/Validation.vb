@@ -41,7 +41,7 @@ Public Class Validation
         Dim members() As MemberInfo = ItemType.GetMembers()
         Dim be As New BusinessErrors
 
-        'Cycle through methods/properties of current UserControl type
+        'Cycle through methods/properties of cls's type
         For x = 0 To members.Length - 1
 
             Dim atts() As Object = members(x).GetCustomAttributes(True)
@@ -74,7 +74,7 @@ Public Class Validation
 
         Dim be As New BusinessErrors
         Dim members() As MemberInfo = ItemType.GetMembers()
-        'Cycle through methods/properties of current UserControl type
+        'Cycle through methods/properties of cls's type
 
         For x = 0 To members.Length - 1
             Dim atts() As Object = members(x).GetCustomAttributes(True)
